@@ -1,0 +1,14 @@
+<%@ Page Language="C#" AutoEventWireup="false" Inherits="_0403Event.Aspx0403Event" %>
+<html>
+<body>
+<form id="Form1" runat="server">
+<asp:TextBox id="txtNum1" runat="server" />
+<asp:RangeValidator id="rvNum1" runat="server" ControlToValidate="txtNum1" Type="Double" MinimumValue="-999999999999999" MaximumValue="999999999999999" ErrorMessage="数値を入力してください" />
+<asp:DropDownList id="cboTerm" runat="server" />
+<asp:TextBox id="txtNum2" runat="server" />
+<asp:RangeValidator id="rvNum2" runat="server" ControlToValidate="txtNum2" Type="Double" MinimumValue="-999999999999999" MaximumValue="999999999999999" ErrorMessage="数値を入力してください" />
+<asp:Button id="cmdCalc" runat="server" Text="＝" />
+<asp:TextBox id="txtAns" runat="server" />
+</form>
+</body>
+</html>
