@@ -10,6 +10,7 @@ Public Class PageTests
     <InlineData(WebUrl, "4", "-6")>
     Public Sub CalculatesWithEachOperator(url As String, num2 As String, product As String)
         Dim page = Open(url)
+        Assert.Equal("utf-8", Client.GetAsync(url).Result.Content.Headers.ContentType.CharSet) ' or a browser garbles the list
         For Each term In {"＋", "－", "×", "÷"}
             Assert.Contains("<option value=""" & term & """>", page)
         Next

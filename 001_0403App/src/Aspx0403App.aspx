@@ -1,4 +1,4 @@
-<%@ Page Language="C#" AutoEventWireup="false" Inherits="_0403App.Aspx0403App" %>
+<%@ Page Language="C#" AutoEventWireup="false" ContentType="text/html; charset=utf-8" Inherits="_0403App.Aspx0403App" %>
 <html>
 <body>
 <form id="Form1" runat="server">

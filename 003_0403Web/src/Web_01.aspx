@@ -1,4 +1,4 @@
-<%@ Page Language="C#" AutoEventWireup="false" Inherits="_0403Web._0403Web" %>
+<%@ Page Language="C#" AutoEventWireup="false" ContentType="text/html; charset=utf-8" Inherits="_0403Web._0403Web" %>
 <html>
 <body>
 <form id="Form1" runat="server">
