@@ -9,8 +9,9 @@ Public Class PageTests
     <InlineData(EventUrl, "1e3", "-1500")>
     <InlineData(WebUrl, "4", "-6")>
     Public Sub CalculatesWithEachOperator(url As String, num2 As String, product As String)
-        Dim page = Open(url)
-        Assert.Equal("utf-8", Client.GetAsync(url).Result.Content.Headers.ContentType.CharSet) ' or a browser garbles the list
+        Dim response = Client.GetAsync(url).Result
+        Assert.Equal("utf-8", response.Content.Headers.ContentType.CharSet) ' or a browser garbles the list
+        Dim page = response.Content.ReadAsStringAsync().Result
         For Each term In {"＋", "－", "×", "÷"}
             Assert.Contains("<option value=""" & term & """>", page)
         Next
@@ -38,11 +39,12 @@ Public Class PageTests
 
     <Fact>
     Public Sub AppEmptyBoxAlertsAndTracesTheWarning()
-        Open("http://127.0.0.1:8081/trace.axd?clear=1")
+        Dim site = New Uri(AppUrl).GetLeftPart(UriPartial.Authority) & "/"
+        Open(site & "trace.axd?clear=1")
         Assert.StartsWith(Alert, Calc(AppUrl, "", "＋", "1").Html)
 
-        Dim last = Regex.Matches(Open("http://127.0.0.1:8081/trace.axd"), "Trace\.axd\?id=\d+").Last().Value
-        Dim trace = WebUtility.HtmlDecode(Open("http://127.0.0.1:8081/" & last)).Replace(ChrW(160), " ")
+        Dim last = Regex.Matches(Open(site & "trace.axd"), "Trace\.axd\?id=\d+").Last().Value
+        Dim trace = WebUtility.HtmlDecode(Open(site & last)).Replace(ChrW(160), " ")
         Assert.Contains("<span style=""color:red"">" & EmptyBoxError, trace)
     End Sub
 
