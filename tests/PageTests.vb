@@ -62,10 +62,10 @@ Public Class PageTests
     End Sub
 
     <Fact>
-    Public Sub WebEmptyBoxEndsInTheErrorPage()
+    Public Sub WebEmptyBoxCalculatesNothing()
         Dim result = Calc(WebUrl, "", "＋", "1")
-        Assert.Equal(HttpStatusCode.InternalServerError, result.Status)
-        Assert.Contains("[System.InvalidCastException]", result.Html)
+        Assert.Equal(HttpStatusCode.OK, result.Status)
+        Assert.Equal("", Field(result.Html, "txtAns"))
     End Sub
 
 End Class

@@ -44,7 +44,7 @@ Public Class _0403Web
     End Sub
 
     Private Sub cmdCalc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCalc.Click
-        If rvNum1.IsValid And rvNum2.IsValid Then
+        If rvNum1.IsValid And rvNum2.IsValid And txtNum1.Text <> "" And txtNum2.Text <> "" Then
             Select Case cboTerm.SelectedValue
                 ' If no Case matches, txtAns keeps its old text.
                 Case "＋" : txtAns.Text = CDbl(txtNum1.Text) + CDbl(txtNum2.Text)
